@@ -20,7 +20,7 @@ Namespace RCK02Net
 				End If
 			End If
 			If tmpDispID = "" Then
-				tmpDispID = LicenseCodec.GenerateDisplayId()
+				tmpDispID = LicenseCodec.RandomLetterPair()
 				LicenseData.GetOrSaveSetting("S", S_CKMIDSD, tmpDispID)
 			End If
 
@@ -48,7 +48,7 @@ Namespace RCK02Net
 			iSaveSoftwareID = 0
 			iSaveLicenseNo = 0
 
-			If UnlockMidMy1(LicenseData.SavedMidCode, "F1872A2A2C47458E547D46FA", UniqeDiskSerial, Disk_Type, SoftwareID) = 0 Then
+			If UnlockMidMy1(LicenseData.PendingCode, "F1872A2A2C47458E547D46FA", UniqeDiskSerial, Disk_Type, SoftwareID) = 0 Then
 				If UnlockACTMy1(LicenseData.SavedCode, "F1872A2A2C47458E547D46FA", iSaveLicenseNo, iSaveSoftwareID, s) = 0 Then
 					If UniqeDiskSerial = s And SoftwareID = iSaveSoftwareID Then
 						LicenseData.MaxAttempts = iSaveLicenseNo

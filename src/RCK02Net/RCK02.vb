@@ -226,7 +226,7 @@ Public Class RCK02
                 ProgramID = ""
             End If
             If ProgramID = "" Then
-                ProgramID = LicenseCodec.GenerateMidKey()
+                ProgramID = LicenseCodec.RandomLetterPair()
                 AppState.GetOrSaveSetting("S", "MIDSD", ProgramID)
             End If
             Dim protCryptoProgramIDNoRet As Boolean = False
@@ -358,13 +358,13 @@ Public Class RCK02
 #Region "Register Code Key Code Region"
     Public Property MyMidCode() As String
         Get
-            Return AppState.MidCode
+            Return AppState.PendingCode
         End Get
         Set(ByVal Value As String)
             If Not (AllowNameSet) Then
                 'Nothing will chage
             Else
-                AppState.MidCode = Value
+                AppState.PendingCode = Value
             End If
         End Set
     End Property
@@ -523,7 +523,7 @@ Public Class RCK02
             ProgramID = ""
         End If
         If ProgramID = "" Then
-            ProgramID = LicenseCodec.GenerateMidKey()
+            ProgramID = LicenseCodec.RandomLetterPair()
             AppState.GetOrSaveSetting("S", "MIDSD2", ProgramID)
         End If
         SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
@@ -645,7 +645,7 @@ Public Class RCK02
             ProgramID = ""
         End If
         If ProgramID = "" Then
-            ProgramID = LicenseCodec.GenerateMidKey()
+            ProgramID = LicenseCodec.RandomLetterPair()
             AppState.GetOrSaveSetting("S", "MIDSD3", ProgramID)
         End If
         SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
@@ -781,7 +781,7 @@ Public Class RCK02
                 ProgramID = ""
             End If
             If ProgramID = "" Then
-                ProgramID = LicenseCodec.GenerateMidKey()
+                ProgramID = LicenseCodec.RandomLetterPair()
                 AppState.GetOrSaveSetting("S", "MIDSD4", ProgramID)
             End If
             SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
@@ -981,7 +981,11 @@ Public Class RCK02
     End Function
 
      Public Function M_GetHDDDSerialNoForSpecificDrive(ByVal Ret_IDE_DRIVE_NUMBER As Main.IDE_DRIVE_NUMBER, ByRef Ret_HDDModuleNo As String) As String
-        Return ""
+        Dim AllDriveInfo As ArrayList = Nothing
+        HardwareIdentifiers.GetDiskSerials(True, AllDriveInfo)
+        If AllDriveInfo Is Nothing OrElse Ret_IDE_DRIVE_NUMBER >= AllDriveInfo.Count Then Return "ABABABABAB"
+        Ret_HDDModuleNo = AllDriveInfo(Ret_IDE_DRIVE_NUMBER).Model
+        Return AllDriveInfo(Ret_IDE_DRIVE_NUMBER).SerialNumber
     End Function
 
     Public Function M_ValidateSerialNoByModel(ByVal pModel As String, ByRef pSerialNoRet As String, ByRef pDriveInfo As System.Collections.Generic.List(Of ModulePublic.DriveInfo)) As Boolean
@@ -1143,7 +1147,7 @@ Public Class RCK02
         ' ID, refresh the stored random keys and raise their change events.
         P_UniqueSeekiD = MyP_UniqueSeekiD
         P_UniqueIDSeeUnikType = MyP_UniqueIDType
-        MyMidCode = AppState.MidCode
+        MyMidCode = AppState.PendingCode
         MyActCode = AppState.SavedCode
         Debug.Print("WriteProperties")
     End Sub
