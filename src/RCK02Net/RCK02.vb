@@ -976,8 +976,8 @@ Public Class RCK02
     End Function
 
     Public Function M_GetHDDLabelNo(ByRef HDD_Drive1 As Main.HDD_Drive) As String
-        ' The numeric value of the enum is used as a character code, so a value of 67 gives "C:".
-        Return VolumeSerialHelper.GetVolumeId(Chr(HDD_Drive1) & ":")
+        ' The numeric value of the enum is used as a character code, so a value of 67 gives "C:\".
+        Return VolumeSerialHelper.GetVolumeId(Chr(HDD_Drive1) & ":\")
     End Function
 
      Public Function M_GetHDDDSerialNoForSpecificDrive(ByVal Ret_IDE_DRIVE_NUMBER As Main.IDE_DRIVE_NUMBER, ByRef Ret_HDDModuleNo As String) As String

@@ -22,7 +22,7 @@ Friend Module VolumeSerialHelper
         On Error GoTo err
         For drive = 67 To 69
             If n = "" Then
-                rootPath = Chr(drive) & ":"
+                rootPath = Chr(drive) & ":\"
             Else
                 rootPath = n
             End If
