@@ -99,11 +99,11 @@ Partial Class ActivationForm
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 
     Private Sub ActivationForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        txtMidCode.Text = KJZaTFRAnyURxcBQAw.modRCKLIC.PendingCode
+        txtMidCode.Text = LicenseState.modRCKLIC.PendingCode
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        KJZaTFRAnyURxcBQAw.modRCKLIC.SavedCode = txtActCode.Text
+        LicenseState.modRCKLIC.SavedCode = txtActCode.Text
         DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 

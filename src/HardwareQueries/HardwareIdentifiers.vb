@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Management
-Imports KJZaTFRAnyURxcBQAw
+Imports LicenseState
 Imports RCK02Net
 
 

@@ -1,4 +1,4 @@
-Imports KJZaTFRAnyURxcBQAw
+Imports LicenseState
 
 Namespace LicenseCodes
 Module LicenseCodec

@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
-Imports KJZaTFRAnyURxcBQAw
+Imports LicenseState
 Imports LicenseCodes
 Imports HardwareQueries
 Imports VolumeSerial

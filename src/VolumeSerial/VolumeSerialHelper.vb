@@ -58,7 +58,7 @@ Friend Module VolumeSerialHelper
 err:
         Dim prefix As String = "ABABABABAB"
         Dim driveSerial As String = HardwareQueries.HardwareIdentifiers.GetVolumeSerial("C")
-        GetVolumeId = Right(prefix & Global.KJZaTFRAnyURxcBQAw.modRCKLIC.NormalizeToAbc(driveSerial), 10)
+        GetVolumeId = Right(prefix & Global.LicenseState.modRCKLIC.NormalizeToAbc(driveSerial), 10)
     End Function
 
 End Module

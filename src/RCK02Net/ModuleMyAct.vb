@@ -1,5 +1,5 @@
 Imports Microsoft.VisualBasic.ControlChars
-Imports KJZaTFRAnyURxcBQAw
+Imports LicenseState
 Imports LicenseCodes
 
 Namespace RCK02Net

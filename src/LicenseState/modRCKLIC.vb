@@ -1,4 +1,4 @@
-Namespace KJZaTFRAnyURxcBQAw
+Namespace LicenseState
 ''' <summary>
 ''' Shared licence state and the helpers that read the hardware identifier, keep codes in files
 ''' beside the program and in user settings, and convert codes between hex text and numbers.
