@@ -34,7 +34,7 @@ Namespace HardwareQueries
 			If tmp <> "" Then
 				tmp = Replace(tmp, "0", "")
 				rProcessorId = Right(tmp, 12)
-				tmp = LicenseData.ConvertHexToAbc(rProcessorId, 0)
+				tmp = modRCKLIC.ConvertHexToAbc(rProcessorId, 0)
 			End If
 			On Error GoTo 0
 
@@ -61,19 +61,19 @@ err_:
 			For Each OneNIC In AllNIC
 				If OneNIC("IPEnabled") = True And OneNIC("MacAddress") <> "" Then
 					OneNIC.Dispose()
-					LicenseData.ComputerId = CStr(OneNIC("MacAddress"))
+					modRCKLIC.ComputerId = CStr(OneNIC("MacAddress"))
 					Exit For
 				End If
 			Next
 			MyWMI.Dispose()
-			If LicenseData.ComputerId <> "" Then
-				LicenseData.ComputerId = Replace(LicenseData.ComputerId, "-", "")
-				LicenseData.ComputerId = Replace(LicenseData.ComputerId, ":", "")
-				tmp = LicenseData.ParseHex(LicenseData.ComputerId)
-				LicenseData.ComputerId = Main.NumToAbc(tmp, 0)
+			If modRCKLIC.ComputerId <> "" Then
+				modRCKLIC.ComputerId = Replace(modRCKLIC.ComputerId, "-", "")
+				modRCKLIC.ComputerId = Replace(modRCKLIC.ComputerId, ":", "")
+				tmp = modRCKLIC.ParseHex(modRCKLIC.ComputerId)
+				modRCKLIC.ComputerId = Main.NumToAbc(tmp, 0)
 			End If
 			On Error GoTo 0
-			GetMacAddress = Right("ABABABABAB" & LicenseData.ComputerId, 10)
+			GetMacAddress = Right("ABABABABAB" & modRCKLIC.ComputerId, 10)
 			Exit Function
 myError:
 			GetMacAddress = "ABABABABAB"
@@ -116,7 +116,7 @@ myError:
 			End If
 
 			If tmp <> "" Then
-				tmp = LicenseData.NormalizeToAbc(tmp)
+				tmp = modRCKLIC.NormalizeToAbc(tmp)
 			End If
 			On Error GoTo 0
 
@@ -280,7 +280,7 @@ err_:
 				End If
 			Next
 
-			CleanSerial = LicenseData.NormalizeToAbc(s)
+			CleanSerial = modRCKLIC.NormalizeToAbc(s)
 
 		End Function
 

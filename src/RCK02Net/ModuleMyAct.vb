@@ -10,7 +10,7 @@ Namespace RCK02Net
 			tmpSeed = "F1872A2A2C47458E547D46FA"
 
 			Const S_CKMIDSD As String = "CKMIDSD"
-			tmpDispID = LicenseData.GetOrSaveSetting("G", S_CKMIDSD, "")
+			tmpDispID = modRCKLIC.GetOrSaveSetting("G", S_CKMIDSD, "")
 			If Len(tmpDispID) <> 2 Then
 				tmpDispID = ""
 			Else
@@ -21,10 +21,10 @@ Namespace RCK02Net
 			End If
 			If tmpDispID = "" Then
 				tmpDispID = LicenseCodec.RandomLetterPair()
-				LicenseData.GetOrSaveSetting("S", S_CKMIDSD, tmpDispID)
+				modRCKLIC.GetOrSaveSetting("S", S_CKMIDSD, tmpDispID)
 			End If
 
-			UniqeDiskSerial = LicenseData.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, Disk_Type)
+			UniqeDiskSerial = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, Disk_Type)
 
 			GenMidCK = GenMidMy1(tmpSeed, tmpDispID, UniqeDiskSerial, Disk_Type, 1)
 
@@ -48,10 +48,10 @@ Namespace RCK02Net
 			iSaveSoftwareID = 0
 			iSaveLicenseNo = 0
 
-			If UnlockMidMy1(LicenseData.PendingCode, "F1872A2A2C47458E547D46FA", UniqeDiskSerial, Disk_Type, SoftwareID) = 0 Then
-				If UnlockACTMy1(LicenseData.SavedCode, "F1872A2A2C47458E547D46FA", iSaveLicenseNo, iSaveSoftwareID, s) = 0 Then
+			If UnlockMidMy1(modRCKLIC.PendingCode, "F1872A2A2C47458E547D46FA", UniqeDiskSerial, Disk_Type, SoftwareID) = 0 Then
+				If UnlockACTMy1(modRCKLIC.SavedCode, "F1872A2A2C47458E547D46FA", iSaveLicenseNo, iSaveSoftwareID, s) = 0 Then
 					If UniqeDiskSerial = s And SoftwareID = iSaveSoftwareID Then
-						LicenseData.MaxAttempts = iSaveLicenseNo
+						modRCKLIC.MaxAttempts = iSaveLicenseNo
 						FOUND_IT = True
 					End If
 				End If

@@ -53,11 +53,11 @@ Public Class RCK02
         MyBase.New()
 
         ' This caption is also used as the message box title in the P_ProgramID setter.
-        AppState.ExpiryDate = "Copy Controller Ver 2.0"
+        modRCKLIC.ExpiryDate = "Copy Controller Ver 2.0"
 
         Randomize(DateAndTime.Timer * 100)
         ' Replaced by a fixed value when the properties are read during Load.
-        AppState.UsageCounter = DateAndTime.Timer
+        modRCKLIC.UsageCounter = DateAndTime.Timer
 
         ' Until Load finishes, MyMidCode and MyActCode accept assignments. Load clears both flags,
         ' and after that their setters drop any value silently.
@@ -126,7 +126,7 @@ Public Class RCK02
     Public Property P_SoftwareID() As Short
         Get
             ' In demo mode callers always see 1, whatever is stored.
-            If AppState.MaxAttempts = 100 Then
+            If modRCKLIC.MaxAttempts = 100 Then
                 Return 1
             Else
                 Return MyP_SoftwareID
@@ -140,7 +140,7 @@ Public Class RCK02
             Else
                 If (Value < 1) Or (Value > 26) Then
                     Call MsgBox("SoftwareID Must Be Between 1 To 26", MsgBoxStyle.Exclamation, "Copy Controller Ver 2.0")
-                ElseIf (AppState.MaxAttempts = 100) And (Value <> 1) Then
+                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> 1) Then
                     ' Value is a ByVal parameter, so this assignment changes nothing stored.
                     ' MyP_SoftwareID keeps its previous value.
                     Value = 1
@@ -197,7 +197,7 @@ Public Class RCK02
     ''' </summary>
     Public Property P_UniqueID() As String
         Get
-            Return AppState.RegistrationName
+            Return modRCKLIC.RegistrationName
         End Get
         Set(ByVal Value As String)
 
@@ -206,7 +206,7 @@ Public Class RCK02
 
     Public Property P_UniqueID_Type() As Main.BASEBORD_HDD_PROC_MAC_LABEL
         Get
-            Return AppState.IdentifierSource
+            Return modRCKLIC.IdentifierSource
         End Get
         Set(ByVal Value As Main.BASEBORD_HDD_PROC_MAC_LABEL)
 
@@ -219,7 +219,7 @@ Public Class RCK02
             ' The MIDSD setting must hold exactly two characters from A to Z. Anything else,
             ' including an empty or missing setting, is replaced by a new key from GenerateMidKey
             ' and saved, so later calls reuse that key.
-            Dim ProgramID As String = AppState.GetOrSaveSetting("G", "MIDSD", "")
+            Dim ProgramID As String = modRCKLIC.GetOrSaveSetting("G", "MIDSD", "")
             If Len(ProgramID) = 2 Then
                 If Not (Asc(Mid(ProgramID, 1, 1)) >= Asc("A") And Asc(Mid(ProgramID, 1, 1)) <= Asc("Z") And Asc(Mid(ProgramID, 2, 1)) >= Asc("A") And Asc(Mid(ProgramID, 2, 1)) <= Asc("Z")) Then ProgramID = ""
             Else
@@ -227,7 +227,7 @@ Public Class RCK02
             End If
             If ProgramID = "" Then
                 ProgramID = LicenseCodec.RandomLetterPair()
-                AppState.GetOrSaveSetting("S", "MIDSD", ProgramID)
+                modRCKLIC.GetOrSaveSetting("S", "MIDSD", ProgramID)
             End If
             Dim protCryptoProgramIDNoRet As Boolean = False
             Dim PipolProgramIDNoRet As String = ""
@@ -239,7 +239,7 @@ Public Class RCK02
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
             ' The MID carries the hardware ID and its source, so it changes when UpdateUniqueKey
             ' picks a different ID.
-            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(ActSequenceNo, ProgramID, AppState.RegistrationName, AppState.IdentifierSource, MyP_SoftwareID, AppState.MaxAttempts, SequenceNo)
+            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(ActSequenceNo, ProgramID, modRCKLIC.RegistrationName, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
             Return Main.PastDasIntoString(MIDCode1, "5444", "")
         End Get
         Set(ByVal Value As String)
@@ -249,7 +249,7 @@ Public Class RCK02
 
     Public Property P_ProgramID() As String
         Get
-            If AppState.MaxAttempts = 100 Then
+            If modRCKLIC.MaxAttempts = 100 Then
                 Return "0123456789ABCDEF01234567"
             Else
                 Dim KeepDateNoRet As Boolean = False
@@ -268,10 +268,10 @@ Public Class RCK02
                 MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
             Else
                 If Len(Value) <> 24 Then
-                    Call MsgBox("ProgramID Must have 24 Character (All Character of ProgramID Must be 0 To 9 OR A To F)", MsgBoxStyle.Exclamation, AppState.ExpiryDate)
-                ElseIf Not (AppState.IsHexString(Value)) Then
-                    Call MsgBox("Invalid ProgramID !,All Character of ProgramID Must be 0 To 9 OR A To F", MsgBoxStyle.Exclamation, AppState.ExpiryDate)
-                ElseIf (AppState.MaxAttempts = 100) And (Value <> "0123456789ABCDEF01234567") Then
+                    Call MsgBox("ProgramID Must have 24 Character (All Character of ProgramID Must be 0 To 9 OR A To F)", MsgBoxStyle.Exclamation, modRCKLIC.ExpiryDate)
+                ElseIf Not (modRCKLIC.IsHexString(Value)) Then
+                    Call MsgBox("Invalid ProgramID !,All Character of ProgramID Must be 0 To 9 OR A To F", MsgBoxStyle.Exclamation, modRCKLIC.ExpiryDate)
+                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> "0123456789ABCDEF01234567") Then
                     ' As in P_SoftwareID, reassigning Value stores nothing, so MyP_ProgramID is
                     ' left unchanged.
                     Value = "0123456789ABCDEF01234567"
@@ -281,7 +281,7 @@ Public Class RCK02
                     ' Comparing with the decoded current value means reassigning the same ID does
                     ' not refresh keys, repaint or raise the event. In demo mode this branch is
                     ' reached only with the demo ID, which is not stored.
-                    If (AppState.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, PipolProgramIDNoRet)) Then
+                    If (modRCKLIC.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, PipolProgramIDNoRet)) Then
                         PipolProgramIDNoRet = ""
                         MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
                         Call LicenseCodec.RefreshStoredRandomKeys()
@@ -295,13 +295,13 @@ Public Class RCK02
 
     Public Property P_LicenseNo() As String
         Get
-            If AppState.MaxAttempts = 100 Then
+            If modRCKLIC.MaxAttempts = 100 Then
                 Return "DEMO"
             Else
                 ' Worked: MaxAttempts 7 gives Str " 7", trimmed to "7", padded to "00007", so the
                 ' result is "L00007". Only the last five characters survive: 123456 gives
                 ' "L23456", and -3 gives "L000-3".
-                Return "L" & Strings.Right("0000" & Trim(Str(AppState.MaxAttempts)), 5)
+                Return "L" & Strings.Right("0000" & Trim(Str(modRCKLIC.MaxAttempts)), 5)
             End If
         End Get
         Set(ByVal Value As String)
@@ -311,7 +311,7 @@ Public Class RCK02
 
     Public Property P_Sequence() As String
         Get
-            If AppState.MaxAttempts = 100 Then
+            If modRCKLIC.MaxAttempts = 100 Then
                 Return "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
             Else
                 Dim KeepDateNoRet As Boolean = False
@@ -335,7 +335,7 @@ Public Class RCK02
                 ElseIf Len(Value) <> 26 Then
                     Call MsgBox("Sequence String length Must be 26 character", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
 
-                ElseIf (AppState.MaxAttempts = 100) And (Value <> "ABCDEFGHIJKLMNOPQRSTUVWXYZ") Then
+                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> "ABCDEFGHIJKLMNOPQRSTUVWXYZ") Then
                     ' Reassigning Value stores nothing, so MyP_Sequence is left unchanged.
                     Value = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                     Call MsgBox("You can not change Sequence no in Demo version", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
@@ -343,7 +343,7 @@ Public Class RCK02
                     PipolSequenceNoRet = ""
                     ' As with the program ID, an unchanged sequence is not stored again and raises
                     ' no event.
-                    If (AppState.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, PipolSequenceNoRet)) Then
+                    If (modRCKLIC.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, PipolSequenceNoRet)) Then
                         PipolSequenceNoRet = ""
                         MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, PipolSequenceNoRet)
                         Call LicenseCodec.RefreshStoredRandomKeys()
@@ -358,26 +358,26 @@ Public Class RCK02
 #Region "Register Code Key Code Region"
     Public Property MyMidCode() As String
         Get
-            Return AppState.PendingCode
+            Return modRCKLIC.PendingCode
         End Get
         Set(ByVal Value As String)
             If Not (AllowNameSet) Then
                 'Nothing will chage
             Else
-                AppState.PendingCode = Value
+                modRCKLIC.PendingCode = Value
             End If
         End Set
     End Property
 
     Public Property MyActCode() As String
         Get
-            Return AppState.SavedCode
+            Return modRCKLIC.SavedCode
         End Get
         Set(ByVal Value As String)
             If Not (AllowActSet) Then
                 'Nothing will chage
             Else
-                AppState.SavedCode = Value
+                modRCKLIC.SavedCode = Value
             End If
         End Set
     End Property
@@ -418,7 +418,7 @@ Public Class RCK02
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
         ' A nonzero result means the MID was rejected, and M_GetAct1 treats it that way.
-        Dim RetValue As Short = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, AppState.MaxAttempts, SequenceNo)
+        Dim RetValue As Short = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
         Return RetValue
     End Function
 
@@ -440,7 +440,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return_Code = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, AppState.MaxAttempts, SequenceNo)
+        Return_Code = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
 
         If (Return_Code <> 0) Then
             ' A failed parse comes back as its number in text. Str puts a leading space before
@@ -452,7 +452,7 @@ Public Class RCK02
             ' GenerateTwoLetterCode("ABX13"). The first two characters are taken from the MID
             ' exactly as passed in.
             SequenceNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode1, 2) & pUniqueID & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodeShortSerial(CalcuProgramIDNo, SequenceNoB4Due, pUniqueID, pSoftwareID, AppState.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodeShortSerial(CalcuProgramIDNo, SequenceNoB4Due, pUniqueID, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
             Return_Result = Main.PastDasIntoString(Act48CodeStr, "4444", "")
             Return Return_Result
         End If
@@ -474,7 +474,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial16(pActivationCode1, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, AppState.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial16(pActivationCode1, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, modRCKLIC.MaxAttempts, SequenceNo)
         ' The outputs are copied whatever the parse result.
         pUniqueID = RetUnProtUniqID
         pSoftwareID = RetUnProtSoftID
@@ -485,7 +485,7 @@ Public Class RCK02
                 ' unchanged code is written again.
                 If pActivationCode1 <> MyActCode1 Then LicenseCodec.AccessLicenseFile1(False, pActivationCode1, pActivationCodeFilePath)
             End If
-            If (AppState.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
+            If (modRCKLIC.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
             ' This check runs after the hardware ID check, so a code that fails both returns -5.
             If (MyP_SoftwareID <> RetUnProtSoftID) Then RetValue = -5
         End If
@@ -516,7 +516,7 @@ Public Class RCK02
 
         ' Uses its own MIDSD2 setting with the same two-letter rule as P_GetMID1, so each kind
         ' keeps a separate key.
-        ProgramID = AppState.GetOrSaveSetting("G", "MIDSD2", "")
+        ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD2", "")
         If Len(ProgramID) = 2 Then
             If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
         Else
@@ -524,13 +524,13 @@ Public Class RCK02
         End If
         If ProgramID = "" Then
             ProgramID = LicenseCodec.RandomLetterPair()
-            AppState.GetOrSaveSetting("S", "MIDSD2", ProgramID)
+            modRCKLIC.GetOrSaveSetting("S", "MIDSD2", ProgramID)
         End If
         SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(SoftLeviUnikCopy, ProgramID, AppState.RegistrationName, AppState.IdentifierSource, MyP_SoftwareID, AppState.MaxAttempts, SequenceNo, pExtraCharacter)
+        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(SoftLeviUnikCopy, ProgramID, modRCKLIC.RegistrationName, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.MaxAttempts, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode2, "5555", "")
         Return 0
     End Function
@@ -548,7 +548,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+        Return LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
     End Function
 
     '********************************************Purpose : Generate Activation Code of MIdcode Provided as String. Retrun Result as String************************************************\\
@@ -575,10 +575,10 @@ Public Class RCK02
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
             ' The extra characters parsed from the MID are discarded. The activation code carries
             ' the pExtraCharacter given to this call.
-            Return_Code = LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacterRet, AppState.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacterRet, modRCKLIC.MaxAttempts, SequenceNo)
             If (Return_Code <> 0) Then Return Trim(Str(Return_Code))
             SeqNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode2, 2) & pUniqueID & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodeSerialPadded(CalcuProgramIDNo, SeqNoB4Due, pUniqueID, pSoftwareID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodeSerialPadded(CalcuProgramIDNo, SeqNoB4Due, pUniqueID, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
             Return Main.PastDasIntoString(Act48CodeStr, "4555", "")
         End If
     End Function
@@ -599,7 +599,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial19(pActivationCode2, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial19(pActivationCode2, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
         pUniqueID = RetUnProtUniqID
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
@@ -610,7 +610,7 @@ Public Class RCK02
             End If
 
 
-            If (AppState.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
+            If (modRCKLIC.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
             If (MyP_SoftwareID <> RetUnProtSoftID) Then RetValue = -5
         End If
         Return RetValue
@@ -638,7 +638,7 @@ Public Class RCK02
         Dim PipolProgramIDNoRet As String = ""
 
         ' Separate MIDSD3 key, with the same two-letter rule.
-        ProgramID = AppState.GetOrSaveSetting("G", "MIDSD3", "")
+        ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD3", "")
         If Len(ProgramID) = 2 Then
             If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
         Else
@@ -646,15 +646,15 @@ Public Class RCK02
         End If
         If ProgramID = "" Then
             ProgramID = LicenseCodec.RandomLetterPair()
-            AppState.GetOrSaveSetting("S", "MIDSD3", ProgramID)
+            modRCKLIC.GetOrSaveSetting("S", "MIDSD3", ProgramID)
         End If
         SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
         ' Unlike kinds 1 and 2, no hardware ID is passed in. MID3 and its activation code are
-        ' therefore not tied to AppState.RegistrationName.
-        MIDCode3 = LicenseCodec.EncodeLongSerial(SoftLeviUnikCopy, ProgramID, AppState.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter)
+        ' therefore not tied to modRCKLIC.RegistrationName.
+        MIDCode3 = LicenseCodec.EncodeLongSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode3, "65555", "")
         Return 0
     End Function
@@ -672,7 +672,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+        Return LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
     End Function
 
     '********************************************Purpose : Generate Activation Code of MIdcode Provided as String. Retrun Result as String************************************************\\
@@ -695,12 +695,12 @@ Public Class RCK02
             protCryptoProgramIDNoRet = False
             PipolProgramIDNoRet = ""
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-            Return_Code = LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, TestStr, AppState.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, TestStr, modRCKLIC.MaxAttempts, SequenceNo)
             If (Return_Code <> 0) Then Return Trim(Str(Return_Code))
             ' The two-letter code therefore uses only the MID prefix and software ID. A MID
             ' starting "AB" with software ID 3 gives the input "AB3".
             SeqNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode, 2) & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodePrefixedSerial(CalcuProgramIDNo, SeqNoB4Due, pSoftwareID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodePrefixedSerial(CalcuProgramIDNo, SeqNoB4Due, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
             Return Main.PastDasIntoString(Act48CodeStr, "75555", "")
         End If
     End Function
@@ -721,7 +721,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial27(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, AppState.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial27(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
             If pIsCreateRCKLIC3_DLLIfSuccess Then
@@ -774,7 +774,7 @@ Public Class RCK02
             Dim protCryptoProgramIDNoRet As Boolean = False
             Dim PipolProgramIDNoRet As String = ""
 
-            ProgramID = AppState.GetOrSaveSetting("G", "MIDSD4", "")
+            ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD4", "")
             If Len(ProgramID) = 2 Then
                 If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
             Else
@@ -782,14 +782,14 @@ Public Class RCK02
             End If
             If ProgramID = "" Then
                 ProgramID = LicenseCodec.RandomLetterPair()
-                AppState.GetOrSaveSetting("S", "MIDSD4", ProgramID)
+                modRCKLIC.GetOrSaveSetting("S", "MIDSD4", ProgramID)
             End If
             SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
             protCryptoProgramIDNoRet = False
             PipolProgramIDNoRet = ""
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
 
-            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(SoftLeviUnikCopy, ProgramID, AppState.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
+            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
             ' Unlike the other kinds, MID4 is returned without a dash mask. It is handed back even
             ' when RetProcCode reports an error.
             pMIDCode = MIDCode4
@@ -832,7 +832,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetFunValue = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, pExtraCharacterWidth, AppState.MaxAttempts, SequenceNo)
+        RetFunValue = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
         Return RetFunValue
     End Function
 
@@ -873,7 +873,7 @@ Public Class RCK02
 
             ' The MID's extra characters are read using the width the caller passes, then
             ' discarded. Only the software ID is used below.
-            Return_Code = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, TempMidCode4_Char, pMIDExtraCharacterWidth, AppState.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, TempMidCode4_Char, pMIDExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
 
 
 
@@ -887,7 +887,7 @@ Public Class RCK02
             ' GenerateTwoLetterCode call is made for kind 4.
             Seq_Uniq_SoftLevi = StrReverse(Mid(pMIDCode, 1, 2))
 
-            Act48CodeStr = LicenseCodec.EncodeVariableWidthSerial(CalcuProgramIDNo, Seq_Uniq_SoftLevi, pSoftwareID, pActExtraCharacter, pActExtraCharacterWidth, AppState.MaxAttempts, SequenceNo, RetProcCode)
+            Act48CodeStr = LicenseCodec.EncodeVariableWidthSerial(CalcuProgramIDNo, Seq_Uniq_SoftLevi, pSoftwareID, pActExtraCharacter, pActExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo, RetProcCode)
             M_GetAct4 = Act48CodeStr
             ' Encoder code -1 becomes "-7" and -2 becomes "-8", replacing the code text assigned
             ' above.
@@ -930,7 +930,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParsePrefixedVariableSerial(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, pExtraCharacterWidth, AppState.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParsePrefixedVariableSerial(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
             If pIsCreateRCKLIC4_DLLIfSuccess Then
@@ -1028,20 +1028,20 @@ Public Class RCK02
         Dim MyActBuil As String = ""
         Dim TestStr As String = ""
 
-        AppState.UsageCounter = 240201
+        modRCKLIC.UsageCounter = 240201
         Call UpdateUniqueKey()
         ' An empty MID is replaced by a new random one. An empty activation code is filled first
         ' from the MYACT setting, then from the licence file. After Load these assignments have no
         ' effect, because the setters are locked.
         If MyMidCode = "" Then MyMidCode = ModuleMyAct.GenMidCK()           'Get New Random Midcode for UnRegistered Software
-        If MyActCode = "" Then MyActCode = AppState.GetOrSaveSetting("G", "MYACT", "")
-        If MyActCode = "" Then MyActCode = AppState.ExchangeLicenseFile(True, "", False)
+        If MyActCode = "" Then MyActCode = modRCKLIC.GetOrSaveSetting("G", "MYACT", "")
+        If MyActCode = "" Then MyActCode = modRCKLIC.ExchangeLicenseFile(True, "", False)
         ' On a failed check the MID is regenerated and the activation code reloaded once, then
         ' checked again. A second failure leads to the demo branch below.
         If Not ModuleMyAct.MyMidCalcul() Then
             MyMidCode = ModuleMyAct.GenMidCK()              'Get New Random Midcode for UnRegistered Software
-            MyActCode = AppState.GetOrSaveSetting("G", "MYACT", "")
-            If MyActCode = "" Then MyActCode = AppState.ExchangeLicenseFile(True, "", False)
+            MyActCode = modRCKLIC.GetOrSaveSetting("G", "MYACT", "")
+            If MyActCode = "" Then MyActCode = modRCKLIC.ExchangeLicenseFile(True, "", False)
             Mychk = ModuleMyAct.MyMidCalcul()
         Else
             Mychk = True
@@ -1077,9 +1077,9 @@ Public Class RCK02
         Dim TestStr As String = ""
         Dim MyActBuil As String = ""
         MyMidCode = ModuleMyAct.GenMidCK()              'Get New Random Midcode for Designer properties
-        MyActCode = AppState.GetOrSaveSetting("G", "MYACT", "")
+        MyActCode = modRCKLIC.GetOrSaveSetting("G", "MYACT", "")
 
-        If MyActCode = "" Then MyActCode = AppState.ExchangeLicenseFile(True, "", False)
+        If MyActCode = "" Then MyActCode = modRCKLIC.ExchangeLicenseFile(True, "", False)
 
         ' MyActCode is cleared before the activation form is shown, and the check is repeated
         ' afterwards. A second failure switches to demo.
@@ -1097,7 +1097,7 @@ Public Class RCK02
                 MyP_SoftwareID = 1
                 ' MaxAttempts = 100 is the demo marker tested throughout this class. From here the
                 ' getters return fixed demo values whatever the fields hold.
-                AppState.MaxAttempts = 100
+                modRCKLIC.MaxAttempts = 100
                 MyP_ProgramID = "0123456789ABCDEF01234567"
                 MyP_Sequence = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                 ' With IsFormLoaded True and demo mode set, P_SoftwareID still raises its change
@@ -1108,7 +1108,7 @@ Public Class RCK02
                 P_ProgramID = MyP_ProgramID
                 P_Sequence = MyP_Sequence
             End If
-            If (AppState.MaxAttempts <> 100) Then
+            If (modRCKLIC.MaxAttempts <> 100) Then
                 DashCodeStr = ""
                 Act48CodeStr = ""
 
@@ -1131,9 +1131,9 @@ Public Class RCK02
         End If
         ' Only a licensed session writes the activation code back, both to the MYACT setting and
         ' to the licence file.
-        If (AppState.MaxAttempts <> 100) Then
-            AppState.GetOrSaveSetting("S", "MYACT", MyActCode)
-            AppState.ExchangeLicenseFile(False, MyActCode, True)
+        If (modRCKLIC.MaxAttempts <> 100) Then
+            modRCKLIC.GetOrSaveSetting("S", "MYACT", MyActCode)
+            modRCKLIC.ExchangeLicenseFile(False, MyActCode, True)
 
             P_SoftwareID = MyP_SoftwareID
             ' The setters take the decoded text and compare it with the current decoded value.
@@ -1147,33 +1147,33 @@ Public Class RCK02
         ' ID, refresh the stored random keys and raise their change events.
         P_UniqueSeekiD = MyP_UniqueSeekiD
         P_UniqueIDSeeUnikType = MyP_UniqueIDType
-        MyMidCode = AppState.PendingCode
-        MyActCode = AppState.SavedCode
+        MyMidCode = modRCKLIC.PendingCode
+        MyActCode = modRCKLIC.SavedCode
         Debug.Print("WriteProperties")
     End Sub
 
     ''' <summary>
-    ''' Sets AppState.RegistrationName. This is the hardware ID used by the MID1 and MID2 encoders
+    ''' Sets modRCKLIC.RegistrationName. This is the hardware ID used by the MID1 and MID2 encoders
     ''' and compared by the kind 1 and 2 activation checks.
     ''' </summary>
     Private Sub UpdateUniqueKey()
         Dim GetUniquieID As Main.AUTO_BASEBORD_HDD_PROC_MAC
         If MyP_UniqueSeekiD = Main.AUTO_MANUAL.E_AUTO_SEEK Then
-            AppState.RegistrationName = AppState.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, AppState.IdentifierSource)       'Returninng Seek UniqID
+            modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
         Else
             ' In manual mode a source found by DetectSetupSource takes precedence over the
             ' configured MyP_UniqueIDType. The configured type is used only when detection yields
             ' E_AUTOSEEK.
-            GetUniquieID = AppState.DetectSetupSource()
+            GetUniquieID = modRCKLIC.DetectSetupSource()
             If GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Then
-                AppState.RegistrationName = AppState.ResolveHardwareId(GetUniquieID, AppState.IdentifierSource)       'Returninng Seek UniqID
+                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(GetUniquieID, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
             Else
-                AppState.RegistrationName = AppState.ResolveHardwareId(MyP_UniqueIDType, AppState.IdentifierSource)       'Returninng Manually Pass UniqID
+                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(MyP_UniqueIDType, modRCKLIC.IdentifierSource)       'Returninng Manually Pass UniqID
             End If
             ' When a specific source was involved, either detected or configured, and the lookup
             ' returned ABABABABAB, the ID is looked up again in auto-seek mode instead.
-            If AppState.RegistrationName = "ABABABABAB" And (GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Or MyP_UniqueIDType <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Then
-                AppState.RegistrationName = AppState.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, AppState.IdentifierSource)
+            If modRCKLIC.RegistrationName = "ABABABABAB" And (GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Or MyP_UniqueIDType <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Then
+                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)
             End If
         End If
     End Sub
@@ -1193,7 +1193,7 @@ Public Class RCK02
     Public Sub ResetMIDCode4()
         ' An empty MIDSD4 fails the two-letter check in P_GetMID4. The next call there generates
         ' and saves a new key, so MIDs issued afterwards differ.
-        AppState.GetOrSaveSetting("S", "MIDSD4", "")
+        modRCKLIC.GetOrSaveSetting("S", "MIDSD4", "")
     End Sub
 End Class
 End Namespace
