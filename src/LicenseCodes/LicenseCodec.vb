@@ -554,14 +554,14 @@ Module LicenseCodec
     Public Function NextRandomValue() As Integer
         Dim temp, relt_ft As Double
         Dim prime As Double = &H1000000
-        temp = UsageCounter * 214013 + 2531011
+        temp = RandomSeed * 214013 + 2531011
         temp = temp / prime
         relt_ft = (temp - Int(temp)) * prime
 
-        UsageCounter = Val(Replace(Str(relt_ft), ".", ""))
+        RandomSeed = Val(Replace(Str(relt_ft), ".", ""))
 
         If InStr(1, Str(relt_ft), "E") <> 0 Then
-            MsgBox("Random sequence Error (1)", MsgBoxStyle.Critical, ExpiryDate)
+            MsgBox("Random sequence Error (1)", MsgBoxStyle.Critical, MessageTitle)
         End If
         NextRandomValue = Val(Right(Trim(Str(relt_ft)), 2))
 
@@ -586,7 +586,7 @@ Module LicenseCodec
             input_regclgs = Mid(input_regclgs, 3)
         End If
 
-        UsageCounter = Val(CStr(Asc(Mid(REG_NBR, 1, 1)) * 255)) + Asc(Mid(REG_NBR, 2, 1)) + iregclg
+        RandomSeed = Val(CStr(Asc(Mid(REG_NBR, 1, 1)) * 255)) + Asc(Mid(REG_NBR, 2, 1)) + iregclg
 
         Call ToLetterValues(input_regclgs, intabc)
 
@@ -685,9 +685,9 @@ Module LicenseCodec
         Dim rg_return, rg_1_c As String
         Dim rg_1 As Integer
         If Check = 0 Then
-            UsageCounter = Year(Today) * 365 + Month(Today) * 30 + Day(Today) * 24 * 60 * 60 + Timer * 100
+            RandomSeed = Year(Today) * 365 + Month(Today) * 30 + Day(Today) * 24 * 60 * 60 + Timer * 100
         Else
-            UsageCounter = Check
+            RandomSeed = Check
         End If
 
         rg_return = ""
@@ -746,7 +746,7 @@ Module LicenseCodec
     End Function
 
     Public Function GenerateTwoLetterCode(ByVal prd_id As String) As String
-        UsageCounter = GetProductCode(prd_id)
+        RandomSeed = GetProductCode(prd_id)
         Dim msstring As String
         msstring = ""
         Dim temp_2 As Integer
@@ -835,7 +835,7 @@ Module LicenseCodec
 
         Dim l As Int16
         l = Len(reltS)
-        UsageCounter = Val(CStr(Asc(Mid(ChrStr, 1, 1)) * 255)) + Asc(Mid(ChrStr, 2, 1))
+        RandomSeed = Val(CStr(Asc(Mid(ChrStr, 1, 1)) * 255)) + Asc(Mid(ChrStr, 2, 1))
 
         Dim temp_in As Int16
 

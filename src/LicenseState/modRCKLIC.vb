@@ -8,14 +8,14 @@ Friend Module modRCKLIC
     Public SerialNumber As String
     Public ActivationCode As String
     Public ComputerId As String
-    Public RegistrationName As String
+    Public UniqueID As String
     Public IdentifierSource As RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_NONE
     Public HardwareLabel As String
-    Public UsageCounter As Double
-    Public ExpiryDate As String
+    Public RandomSeed As Double
+    Public MessageTitle As String
     Public PendingCode As String = ""
     Public SavedCode As String = ""
-    Public MaxAttempts As Double = 100
+    Public LicenseNo As Double = 100
 
     ''' <summary>
     ''' Tries sources in a fixed order: board, disk, processor, MAC, then volume (automatic mode

@@ -51,7 +51,7 @@ Namespace RCK02Net
 			If UnlockMidMy1(modRCKLIC.PendingCode, "F1872A2A2C47458E547D46FA", UniqeDiskSerial, Disk_Type, SoftwareID) = 0 Then
 				If UnlockACTMy1(modRCKLIC.SavedCode, "F1872A2A2C47458E547D46FA", iSaveLicenseNo, iSaveSoftwareID, s) = 0 Then
 					If UniqeDiskSerial = s And SoftwareID = iSaveSoftwareID Then
-						modRCKLIC.MaxAttempts = iSaveLicenseNo
+						modRCKLIC.LicenseNo = iSaveLicenseNo
 						FOUND_IT = True
 					End If
 				End If

@@ -53,11 +53,11 @@ Public Class RCK02
         MyBase.New()
 
         ' This caption is also used as the message box title in the P_ProgramID setter.
-        modRCKLIC.ExpiryDate = "Copy Controller Ver 2.0"
+        modRCKLIC.MessageTitle = "Copy Controller Ver 2.0"
 
         Randomize(DateAndTime.Timer * 100)
         ' Replaced by a fixed value when the properties are read during Load.
-        modRCKLIC.UsageCounter = DateAndTime.Timer
+        modRCKLIC.RandomSeed = DateAndTime.Timer
 
         ' Until Load finishes, MyMidCode and MyActCode accept assignments. Load clears both flags,
         ' and after that their setters drop any value silently.
@@ -126,7 +126,7 @@ Public Class RCK02
     Public Property P_SoftwareID() As Short
         Get
             ' In demo mode callers always see 1, whatever is stored.
-            If modRCKLIC.MaxAttempts = 100 Then
+            If modRCKLIC.LicenseNo = 100 Then
                 Return 1
             Else
                 Return MyP_SoftwareID
@@ -140,7 +140,7 @@ Public Class RCK02
             Else
                 If (Value < 1) Or (Value > 26) Then
                     Call MsgBox("SoftwareID Must Be Between 1 To 26", MsgBoxStyle.Exclamation, "Copy Controller Ver 2.0")
-                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> 1) Then
+                ElseIf (modRCKLIC.LicenseNo = 100) And (Value <> 1) Then
                     ' Value is a ByVal parameter, so this assignment changes nothing stored.
                     ' MyP_SoftwareID keeps its previous value.
                     Value = 1
@@ -197,7 +197,7 @@ Public Class RCK02
     ''' </summary>
     Public Property P_UniqueID() As String
         Get
-            Return modRCKLIC.RegistrationName
+            Return modRCKLIC.UniqueID
         End Get
         Set(ByVal Value As String)
 
@@ -239,7 +239,7 @@ Public Class RCK02
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
             ' The MID carries the hardware ID and its source, so it changes when UpdateUniqueKey
             ' picks a different ID.
-            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(ActSequenceNo, ProgramID, modRCKLIC.RegistrationName, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
+            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(ActSequenceNo, ProgramID, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo)
             Return Main.PastDasIntoString(MIDCode1, "5444", "")
         End Get
         Set(ByVal Value As String)
@@ -249,7 +249,7 @@ Public Class RCK02
 
     Public Property P_ProgramID() As String
         Get
-            If modRCKLIC.MaxAttempts = 100 Then
+            If modRCKLIC.LicenseNo = 100 Then
                 Return "0123456789ABCDEF01234567"
             Else
                 Dim KeepDateNoRet As Boolean = False
@@ -268,10 +268,10 @@ Public Class RCK02
                 MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
             Else
                 If Len(Value) <> 24 Then
-                    Call MsgBox("ProgramID Must have 24 Character (All Character of ProgramID Must be 0 To 9 OR A To F)", MsgBoxStyle.Exclamation, modRCKLIC.ExpiryDate)
+                    Call MsgBox("ProgramID Must have 24 Character (All Character of ProgramID Must be 0 To 9 OR A To F)", MsgBoxStyle.Exclamation, modRCKLIC.MessageTitle)
                 ElseIf Not (modRCKLIC.IsHexString(Value)) Then
-                    Call MsgBox("Invalid ProgramID !,All Character of ProgramID Must be 0 To 9 OR A To F", MsgBoxStyle.Exclamation, modRCKLIC.ExpiryDate)
-                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> "0123456789ABCDEF01234567") Then
+                    Call MsgBox("Invalid ProgramID !,All Character of ProgramID Must be 0 To 9 OR A To F", MsgBoxStyle.Exclamation, modRCKLIC.MessageTitle)
+                ElseIf (modRCKLIC.LicenseNo = 100) And (Value <> "0123456789ABCDEF01234567") Then
                     ' As in P_SoftwareID, reassigning Value stores nothing, so MyP_ProgramID is
                     ' left unchanged.
                     Value = "0123456789ABCDEF01234567"
@@ -281,7 +281,7 @@ Public Class RCK02
                     ' Comparing with the decoded current value means reassigning the same ID does
                     ' not refresh keys, repaint or raise the event. In demo mode this branch is
                     ' reached only with the demo ID, which is not stored.
-                    If (modRCKLIC.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, PipolProgramIDNoRet)) Then
+                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, PipolProgramIDNoRet)) Then
                         PipolProgramIDNoRet = ""
                         MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
                         Call LicenseCodec.RefreshStoredRandomKeys()
@@ -295,13 +295,13 @@ Public Class RCK02
 
     Public Property P_LicenseNo() As String
         Get
-            If modRCKLIC.MaxAttempts = 100 Then
+            If modRCKLIC.LicenseNo = 100 Then
                 Return "DEMO"
             Else
-                ' Worked: MaxAttempts 7 gives Str " 7", trimmed to "7", padded to "00007", so the
+                ' Worked: LicenseNo 7 gives Str " 7", trimmed to "7", padded to "00007", so the
                 ' result is "L00007". Only the last five characters survive: 123456 gives
                 ' "L23456", and -3 gives "L000-3".
-                Return "L" & Strings.Right("0000" & Trim(Str(modRCKLIC.MaxAttempts)), 5)
+                Return "L" & Strings.Right("0000" & Trim(Str(modRCKLIC.LicenseNo)), 5)
             End If
         End Get
         Set(ByVal Value As String)
@@ -311,7 +311,7 @@ Public Class RCK02
 
     Public Property P_Sequence() As String
         Get
-            If modRCKLIC.MaxAttempts = 100 Then
+            If modRCKLIC.LicenseNo = 100 Then
                 Return "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
             Else
                 Dim KeepDateNoRet As Boolean = False
@@ -335,7 +335,7 @@ Public Class RCK02
                 ElseIf Len(Value) <> 26 Then
                     Call MsgBox("Sequence String length Must be 26 character", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
 
-                ElseIf (modRCKLIC.MaxAttempts = 100) And (Value <> "ABCDEFGHIJKLMNOPQRSTUVWXYZ") Then
+                ElseIf (modRCKLIC.LicenseNo = 100) And (Value <> "ABCDEFGHIJKLMNOPQRSTUVWXYZ") Then
                     ' Reassigning Value stores nothing, so MyP_Sequence is left unchanged.
                     Value = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                     Call MsgBox("You can not change Sequence no in Demo version", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
@@ -343,7 +343,7 @@ Public Class RCK02
                     PipolSequenceNoRet = ""
                     ' As with the program ID, an unchanged sequence is not stored again and raises
                     ' no event.
-                    If (modRCKLIC.MaxAttempts <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, PipolSequenceNoRet)) Then
+                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, PipolSequenceNoRet)) Then
                         PipolSequenceNoRet = ""
                         MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, PipolSequenceNoRet)
                         Call LicenseCodec.RefreshStoredRandomKeys()
@@ -418,7 +418,7 @@ Public Class RCK02
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
         ' A nonzero result means the MID was rejected, and M_GetAct1 treats it that way.
-        Dim RetValue As Short = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
+        Dim RetValue As Short = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.LicenseNo, SequenceNo)
         Return RetValue
     End Function
 
@@ -440,7 +440,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return_Code = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
+        Return_Code = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.LicenseNo, SequenceNo)
 
         If (Return_Code <> 0) Then
             ' A failed parse comes back as its number in text. Str puts a leading space before
@@ -452,7 +452,7 @@ Public Class RCK02
             ' GenerateTwoLetterCode("ABX13"). The first two characters are taken from the MID
             ' exactly as passed in.
             SequenceNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode1, 2) & pUniqueID & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodeShortSerial(CalcuProgramIDNo, SequenceNoB4Due, pUniqueID, pSoftwareID, modRCKLIC.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodeShortSerial(CalcuProgramIDNo, SequenceNoB4Due, pUniqueID, pSoftwareID, modRCKLIC.LicenseNo, SequenceNo)
             Return_Result = Main.PastDasIntoString(Act48CodeStr, "4444", "")
             Return Return_Result
         End If
@@ -474,7 +474,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial16(pActivationCode1, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, modRCKLIC.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial16(pActivationCode1, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, modRCKLIC.LicenseNo, SequenceNo)
         ' The outputs are copied whatever the parse result.
         pUniqueID = RetUnProtUniqID
         pSoftwareID = RetUnProtSoftID
@@ -485,7 +485,7 @@ Public Class RCK02
                 ' unchanged code is written again.
                 If pActivationCode1 <> MyActCode1 Then LicenseCodec.AccessLicenseFile1(False, pActivationCode1, pActivationCodeFilePath)
             End If
-            If (modRCKLIC.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
+            If (modRCKLIC.UniqueID <> RetUnProtUniqID) Then RetValue = -4
             ' This check runs after the hardware ID check, so a code that fails both returns -5.
             If (MyP_SoftwareID <> RetUnProtSoftID) Then RetValue = -5
         End If
@@ -530,7 +530,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(SoftLeviUnikCopy, ProgramID, modRCKLIC.RegistrationName, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.MaxAttempts, SequenceNo, pExtraCharacter)
+        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(SoftLeviUnikCopy, ProgramID, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode2, "5555", "")
         Return 0
     End Function
@@ -548,7 +548,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+        Return LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
     End Function
 
     '********************************************Purpose : Generate Activation Code of MIdcode Provided as String. Retrun Result as String************************************************\\
@@ -575,10 +575,10 @@ Public Class RCK02
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
             ' The extra characters parsed from the MID are discarded. The activation code carries
             ' the pExtraCharacter given to this call.
-            Return_Code = LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacterRet, modRCKLIC.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacterRet, modRCKLIC.LicenseNo, SequenceNo)
             If (Return_Code <> 0) Then Return Trim(Str(Return_Code))
             SeqNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode2, 2) & pUniqueID & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodeSerialPadded(CalcuProgramIDNo, SeqNoB4Due, pUniqueID, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodeSerialPadded(CalcuProgramIDNo, SeqNoB4Due, pUniqueID, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
             Return Main.PastDasIntoString(Act48CodeStr, "4555", "")
         End If
     End Function
@@ -599,7 +599,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial19(pActivationCode2, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial19(pActivationCode2, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
         pUniqueID = RetUnProtUniqID
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
@@ -610,7 +610,7 @@ Public Class RCK02
             End If
 
 
-            If (modRCKLIC.RegistrationName <> RetUnProtUniqID) Then RetValue = -4
+            If (modRCKLIC.UniqueID <> RetUnProtUniqID) Then RetValue = -4
             If (MyP_SoftwareID <> RetUnProtSoftID) Then RetValue = -5
         End If
         Return RetValue
@@ -653,8 +653,8 @@ Public Class RCK02
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
         ' Unlike kinds 1 and 2, no hardware ID is passed in. MID3 and its activation code are
-        ' therefore not tied to modRCKLIC.RegistrationName.
-        MIDCode3 = LicenseCodec.EncodeLongSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter)
+        ' therefore not tied to modRCKLIC.UniqueID.
+        MIDCode3 = LicenseCodec.EncodeLongSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode3, "65555", "")
         Return 0
     End Function
@@ -672,7 +672,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        Return LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+        Return LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
     End Function
 
     '********************************************Purpose : Generate Activation Code of MIdcode Provided as String. Retrun Result as String************************************************\\
@@ -695,12 +695,12 @@ Public Class RCK02
             protCryptoProgramIDNoRet = False
             PipolProgramIDNoRet = ""
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-            Return_Code = LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, TestStr, modRCKLIC.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, TestStr, modRCKLIC.LicenseNo, SequenceNo)
             If (Return_Code <> 0) Then Return Trim(Str(Return_Code))
             ' The two-letter code therefore uses only the MID prefix and software ID. A MID
             ' starting "AB" with software ID 3 gives the input "AB3".
             SeqNoB4Due = LicenseCodec.GenerateTwoLetterCode(Strings.Left(pMIDCode, 2) & CStr(pSoftwareID))
-            Act48CodeStr = LicenseCodec.EncodePrefixedSerial(CalcuProgramIDNo, SeqNoB4Due, pSoftwareID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+            Act48CodeStr = LicenseCodec.EncodePrefixedSerial(CalcuProgramIDNo, SeqNoB4Due, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
             Return Main.PastDasIntoString(Act48CodeStr, "75555", "")
         End If
     End Function
@@ -721,7 +721,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParseSerial27(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, modRCKLIC.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParseSerial27(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
             If pIsCreateRCKLIC3_DLLIfSuccess Then
@@ -789,7 +789,7 @@ Public Class RCK02
             PipolProgramIDNoRet = ""
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
 
-            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.MaxAttempts, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
+            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
             ' Unlike the other kinds, MID4 is returned without a dash mask. It is handed back even
             ' when RetProcCode reports an error.
             pMIDCode = MIDCode4
@@ -832,7 +832,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetFunValue = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
+        RetFunValue = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo)
         Return RetFunValue
     End Function
 
@@ -873,7 +873,7 @@ Public Class RCK02
 
             ' The MID's extra characters are read using the width the caller passes, then
             ' discarded. Only the software ID is used below.
-            Return_Code = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, TempMidCode4_Char, pMIDExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
+            Return_Code = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, TempMidCode4_Char, pMIDExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo)
 
 
 
@@ -887,7 +887,7 @@ Public Class RCK02
             ' GenerateTwoLetterCode call is made for kind 4.
             Seq_Uniq_SoftLevi = StrReverse(Mid(pMIDCode, 1, 2))
 
-            Act48CodeStr = LicenseCodec.EncodeVariableWidthSerial(CalcuProgramIDNo, Seq_Uniq_SoftLevi, pSoftwareID, pActExtraCharacter, pActExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo, RetProcCode)
+            Act48CodeStr = LicenseCodec.EncodeVariableWidthSerial(CalcuProgramIDNo, Seq_Uniq_SoftLevi, pSoftwareID, pActExtraCharacter, pActExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo, RetProcCode)
             M_GetAct4 = Act48CodeStr
             ' Encoder code -1 becomes "-7" and -2 becomes "-8", replacing the code text assigned
             ' above.
@@ -930,7 +930,7 @@ Public Class RCK02
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        RetValue = LicenseCodec.ParsePrefixedVariableSerial(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.MaxAttempts, SequenceNo)
+        RetValue = LicenseCodec.ParsePrefixedVariableSerial(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
             If pIsCreateRCKLIC4_DLLIfSuccess Then
@@ -1011,7 +1011,7 @@ Public Class RCK02
     Private Sub ReadProperties()
         ' Keeps a copy of the software ID before Storing_SoftwareID_Unik can reset MyP_SoftwareID
         ' to 1 for demo. KPKDesignModeRun restores it from this copy when not in demo mode. When
-        ' MaxAttempts is already 100 the getter returns 1, so the copy is 1 as well.
+        ' LicenseNo is already 100 the getter returns 1, so the copy is 1 as well.
         MyP_MIDSD4_SoftID = P_SoftwareID
         Call Storing_SoftwareID_Unik()
         Debug.Print("ReadProperties")
@@ -1028,7 +1028,7 @@ Public Class RCK02
         Dim MyActBuil As String = ""
         Dim TestStr As String = ""
 
-        modRCKLIC.UsageCounter = 240201
+        modRCKLIC.RandomSeed = 240201
         Call UpdateUniqueKey()
         ' An empty MID is replaced by a new random one. An empty activation code is filled first
         ' from the MYACT setting, then from the licence file. After Load these assignments have no
@@ -1054,7 +1054,7 @@ Public Class RCK02
 
             MyActnNew.ShowDialog()
             ' These demo values are stored in the same ShuffleKeyString(True, ...) form the
-            ' setters use. MaxAttempts is not set to 100 on this path, so the P_ getters return
+            ' setters use. LicenseNo is not set to 100 on this path, so the P_ getters return
             ' these stored values rather than their demo constants.
             MyP_SoftwareID = 1
             MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, "0123456789ABCDEF01234567", "")
@@ -1095,9 +1095,9 @@ Public Class RCK02
             If Not ModuleMyAct.MyMidCalcul() Then
                 'LOAD IN DEMO VERSION
                 MyP_SoftwareID = 1
-                ' MaxAttempts = 100 is the demo marker tested throughout this class. From here the
+                ' LicenseNo = 100 is the demo marker tested throughout this class. From here the
                 ' getters return fixed demo values whatever the fields hold.
-                modRCKLIC.MaxAttempts = 100
+                modRCKLIC.LicenseNo = 100
                 MyP_ProgramID = "0123456789ABCDEF01234567"
                 MyP_Sequence = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                 ' With IsFormLoaded True and demo mode set, P_SoftwareID still raises its change
@@ -1108,7 +1108,7 @@ Public Class RCK02
                 P_ProgramID = MyP_ProgramID
                 P_Sequence = MyP_Sequence
             End If
-            If (modRCKLIC.MaxAttempts <> 100) Then
+            If (modRCKLIC.LicenseNo <> 100) Then
                 DashCodeStr = ""
                 Act48CodeStr = ""
 
@@ -1131,7 +1131,7 @@ Public Class RCK02
         End If
         ' Only a licensed session writes the activation code back, both to the MYACT setting and
         ' to the licence file.
-        If (modRCKLIC.MaxAttempts <> 100) Then
+        If (modRCKLIC.LicenseNo <> 100) Then
             modRCKLIC.GetOrSaveSetting("S", "MYACT", MyActCode)
             modRCKLIC.ExchangeLicenseFile(False, MyActCode, True)
 
@@ -1153,27 +1153,27 @@ Public Class RCK02
     End Sub
 
     ''' <summary>
-    ''' Sets modRCKLIC.RegistrationName. This is the hardware ID used by the MID1 and MID2 encoders
+    ''' Sets modRCKLIC.UniqueID. This is the hardware ID used by the MID1 and MID2 encoders
     ''' and compared by the kind 1 and 2 activation checks.
     ''' </summary>
     Private Sub UpdateUniqueKey()
         Dim GetUniquieID As Main.AUTO_BASEBORD_HDD_PROC_MAC
         If MyP_UniqueSeekiD = Main.AUTO_MANUAL.E_AUTO_SEEK Then
-            modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
+            modRCKLIC.UniqueID = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
         Else
             ' In manual mode a source found by DetectSetupSource takes precedence over the
             ' configured MyP_UniqueIDType. The configured type is used only when detection yields
             ' E_AUTOSEEK.
             GetUniquieID = modRCKLIC.DetectSetupSource()
             If GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Then
-                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(GetUniquieID, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
+                modRCKLIC.UniqueID = modRCKLIC.ResolveHardwareId(GetUniquieID, modRCKLIC.IdentifierSource)       'Returninng Seek UniqID
             Else
-                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(MyP_UniqueIDType, modRCKLIC.IdentifierSource)       'Returninng Manually Pass UniqID
+                modRCKLIC.UniqueID = modRCKLIC.ResolveHardwareId(MyP_UniqueIDType, modRCKLIC.IdentifierSource)       'Returninng Manually Pass UniqID
             End If
             ' When a specific source was involved, either detected or configured, and the lookup
             ' returned ABABABABAB, the ID is looked up again in auto-seek mode instead.
-            If modRCKLIC.RegistrationName = "ABABABABAB" And (GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Or MyP_UniqueIDType <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Then
-                modRCKLIC.RegistrationName = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)
+            If modRCKLIC.UniqueID = "ABABABABAB" And (GetUniquieID <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK Or MyP_UniqueIDType <> Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Then
+                modRCKLIC.UniqueID = modRCKLIC.ResolveHardwareId(Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK, modRCKLIC.IdentifierSource)
             End If
         End If
     End Sub
