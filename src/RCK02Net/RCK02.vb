@@ -31,7 +31,7 @@ Public Class RCK02
     Dim MyP_Sequence As String = ""         'Local Copy of P_Sequence Property
     Dim MyP_UniqueSeekiD As Main.AUTO_MANUAL = Main.AUTO_MANUAL.E_AUTO_SEEK     'Local Copy of P_UniqueSeekiD Property
     Dim MyP_UniqueIDType As Main.AUTO_BASEBORD_HDD_PROC_MAC = Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK   'Local Copy of P_UniqueIDSeeUnikType Property
-    Dim MyP_MIDSD4_SoftID As Short
+    Dim MySavedSoftwareID As Short
 
     Dim MyActCode1 As String
     Dim MyActCode2 As String
@@ -215,23 +215,23 @@ Public Class RCK02
     'Read as Read Only
     Public Property P_GetMID1() As String
         Get
-            Dim ActSequenceNo, SequenceNo, MIDCode1 As String
+            Dim CalcuProgramIDNo, SequenceNo, MIDCode1 As String
             ' The MIDSD setting must hold exactly two characters from A to Z. Anything else,
-            ' including an empty or missing setting, is replaced by a new key from GenerateMidKey
+            ' including an empty or missing setting, is replaced by a new key from RandomLetterPair
             ' and saved, so later calls reuse that key.
-            Dim ProgramID As String = modRCKLIC.GetOrSaveSetting("G", "MIDSD", "")
-            If Len(ProgramID) = 2 Then
-                If Not (Asc(Mid(ProgramID, 1, 1)) >= Asc("A") And Asc(Mid(ProgramID, 1, 1)) <= Asc("Z") And Asc(Mid(ProgramID, 2, 1)) >= Asc("A") And Asc(Mid(ProgramID, 2, 1)) <= Asc("Z")) Then ProgramID = ""
+            Dim MidSeed As String = modRCKLIC.GetOrSaveSetting("G", "MIDSD", "")
+            If Len(MidSeed) = 2 Then
+                If Not (Asc(Mid(MidSeed, 1, 1)) >= Asc("A") And Asc(Mid(MidSeed, 1, 1)) <= Asc("Z") And Asc(Mid(MidSeed, 2, 1)) >= Asc("A") And Asc(Mid(MidSeed, 2, 1)) <= Asc("Z")) Then MidSeed = ""
             Else
-                ProgramID = ""
+                MidSeed = ""
             End If
-            If ProgramID = "" Then
-                ProgramID = LicenseCodec.RandomLetterPair()
-                modRCKLIC.GetOrSaveSetting("S", "MIDSD", ProgramID)
+            If MidSeed = "" Then
+                MidSeed = LicenseCodec.RandomLetterPair()
+                modRCKLIC.GetOrSaveSetting("S", "MIDSD", MidSeed)
             End If
             Dim protCryptoProgramIDNoRet As Boolean = False
             Dim PipolProgramIDNoRet As String = ""
-            ActSequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
             ' The flag and buffer are reset so the second ShuffleKeyString call starts from the
             ' same inputs as the first.
             protCryptoProgramIDNoRet = False
@@ -239,7 +239,7 @@ Public Class RCK02
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
             ' The MID carries the hardware ID and its source, so it changes when UpdateUniqueKey
             ' picks a different ID.
-            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(ActSequenceNo, ProgramID, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo)
+            MIDCode1 = LicenseCodec.EncodeSerialWithLabel(CalcuProgramIDNo, MidSeed, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo)
             Return Main.PastDasIntoString(MIDCode1, "5444", "")
         End Get
         Set(ByVal Value As String)
@@ -510,27 +510,27 @@ Public Class RCK02
         If (Len(pExtraCharacter) <> 3) Then Return -1     'Invalid DesciptCode Length
         If Not (LicenseCodec.IsUpperLetterCode(pExtraCharacter)) Then Return -2
 
-        Dim SoftLeviUnikCopy, ProgramID, SequenceNo, MIDCode2 As String
+        Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode2 As String
         Dim protCryptoProgramIDNoRet As Boolean = False
         Dim PipolProgramIDNoRet As String = ""
 
         ' Uses its own MIDSD2 setting with the same two-letter rule as P_GetMID1, so each kind
         ' keeps a separate key.
-        ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD2", "")
-        If Len(ProgramID) = 2 Then
-            If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
+        MidSeed = modRCKLIC.GetOrSaveSetting("G", "MIDSD2", "")
+        If Len(MidSeed) = 2 Then
+            If Not (LicenseCodec.IsUpperLetterCode(MidSeed)) Then MidSeed = ""
         Else
-            ProgramID = ""
+            MidSeed = ""
         End If
-        If ProgramID = "" Then
-            ProgramID = LicenseCodec.RandomLetterPair()
-            modRCKLIC.GetOrSaveSetting("S", "MIDSD2", ProgramID)
+        If MidSeed = "" Then
+            MidSeed = LicenseCodec.RandomLetterPair()
+            modRCKLIC.GetOrSaveSetting("S", "MIDSD2", MidSeed)
         End If
-        SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
-        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(SoftLeviUnikCopy, ProgramID, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo, pExtraCharacter)
+        MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(CalcuProgramIDNo, MidSeed, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode2, "5555", "")
         Return 0
     End Function
@@ -633,28 +633,28 @@ Public Class RCK02
         If (Len(pExtraCharacter) <> 20) Then Return -1     'Invalid DesciptCode Length
         If Not (LicenseCodec.IsUpperLetterCode(pExtraCharacter)) Then Return -2
 
-        Dim SoftLeviUnikCopy, ProgramID, SequenceNo, MIDCode3 As String
+        Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode3 As String
         Dim protCryptoProgramIDNoRet As Boolean = False
         Dim PipolProgramIDNoRet As String = ""
 
         ' Separate MIDSD3 key, with the same two-letter rule.
-        ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD3", "")
-        If Len(ProgramID) = 2 Then
-            If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
+        MidSeed = modRCKLIC.GetOrSaveSetting("G", "MIDSD3", "")
+        If Len(MidSeed) = 2 Then
+            If Not (LicenseCodec.IsUpperLetterCode(MidSeed)) Then MidSeed = ""
         Else
-            ProgramID = ""
+            MidSeed = ""
         End If
-        If ProgramID = "" Then
-            ProgramID = LicenseCodec.RandomLetterPair()
-            modRCKLIC.GetOrSaveSetting("S", "MIDSD3", ProgramID)
+        If MidSeed = "" Then
+            MidSeed = LicenseCodec.RandomLetterPair()
+            modRCKLIC.GetOrSaveSetting("S", "MIDSD3", MidSeed)
         End If
-        SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
         protCryptoProgramIDNoRet = False
         PipolProgramIDNoRet = ""
         SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
         ' Unlike kinds 1 and 2, no hardware ID is passed in. MID3 and its activation code are
         ' therefore not tied to modRCKLIC.UniqueID.
-        MIDCode3 = LicenseCodec.EncodeLongSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter)
+        MIDCode3 = LicenseCodec.EncodeLongSerial(CalcuProgramIDNo, MidSeed, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode3, "65555", "")
         Return 0
     End Function
@@ -770,26 +770,26 @@ Public Class RCK02
         ElseIf Not (LicenseCodec.IsUpperLetterCode(pExtraCharacter)) Then
             RetValue = -2
         Else
-            Dim SoftLeviUnikCopy, ProgramID, SequenceNo, MIDCode4 As String
+            Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode4 As String
             Dim protCryptoProgramIDNoRet As Boolean = False
             Dim PipolProgramIDNoRet As String = ""
 
-            ProgramID = modRCKLIC.GetOrSaveSetting("G", "MIDSD4", "")
-            If Len(ProgramID) = 2 Then
-                If Not (LicenseCodec.IsUpperLetterCode(ProgramID)) Then ProgramID = ""
+            MidSeed = modRCKLIC.GetOrSaveSetting("G", "MIDSD4", "")
+            If Len(MidSeed) = 2 Then
+                If Not (LicenseCodec.IsUpperLetterCode(MidSeed)) Then MidSeed = ""
             Else
-                ProgramID = ""
+                MidSeed = ""
             End If
-            If ProgramID = "" Then
-                ProgramID = LicenseCodec.RandomLetterPair()
-                modRCKLIC.GetOrSaveSetting("S", "MIDSD4", ProgramID)
+            If MidSeed = "" Then
+                MidSeed = LicenseCodec.RandomLetterPair()
+                modRCKLIC.GetOrSaveSetting("S", "MIDSD4", MidSeed)
             End If
-            SoftLeviUnikCopy = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
             protCryptoProgramIDNoRet = False
             PipolProgramIDNoRet = ""
             SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
 
-            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(SoftLeviUnikCopy, ProgramID, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
+            MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(CalcuProgramIDNo, MidSeed, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
             ' Unlike the other kinds, MID4 is returned without a dash mask. It is handed back even
             ' when RetProcCode reports an error.
             pMIDCode = MIDCode4
@@ -1012,7 +1012,7 @@ Public Class RCK02
         ' Keeps a copy of the software ID before Storing_SoftwareID_Unik can reset MyP_SoftwareID
         ' to 1 for demo. KPKDesignModeRun restores it from this copy when not in demo mode. When
         ' LicenseNo is already 100 the getter returns 1, so the copy is 1 as well.
-        MyP_MIDSD4_SoftID = P_SoftwareID
+        MySavedSoftwareID = P_SoftwareID
         Call Storing_SoftwareID_Unik()
         Debug.Print("ReadProperties")
     End Sub
@@ -1120,7 +1120,7 @@ Public Class RCK02
                 End If
                 ' Restores the software ID saved by ReadProperties, undoing a demo reset to 1 made
                 ' earlier in the same load.
-                MyP_SoftwareID = MyP_MIDSD4_SoftID
+                MyP_SoftwareID = MySavedSoftwareID
             End If
         End If
         ' Whatever path ran above, the decoded sequence must pass ValidateKeyText. Any nonzero
