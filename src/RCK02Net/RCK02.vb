@@ -229,14 +229,8 @@ Public Class RCK02
                 MidSeed = LicenseCodec.RandomLetterPair()
                 modRCKLIC.GetOrSaveSetting("S", "MIDSD", MidSeed)
             End If
-            Dim protCryptoProgramIDNoRet As Boolean = False
-            Dim PipolProgramIDNoRet As String = ""
-            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-            ' The flag and buffer are reset so the second ShuffleKeyString call starts from the
-            ' same inputs as the first.
-            protCryptoProgramIDNoRet = False
-            PipolProgramIDNoRet = ""
-            SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+            SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
             ' The MID carries the hardware ID and its source, so it changes when UpdateUniqueKey
             ' picks a different ID.
             MIDCode1 = LicenseCodec.EncodeSerialWithLabel(CalcuProgramIDNo, MidSeed, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo)
@@ -252,20 +246,16 @@ Public Class RCK02
             If modRCKLIC.LicenseNo = 100 Then
                 Return "0123456789ABCDEF01234567"
             Else
-                Dim KeepDateNoRet As Boolean = False
-                Dim PgmIDNoRet As String = ""
                 ' The field holds the ShuffleKeyString(True, ...) form; passing False returns the
                 ' text the setter was given.
-                Return LicenseCodec.ShuffleKeyString(KeepDateNoRet, MyP_ProgramID, PgmIDNoRet)
+                Return LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
             End If
         End Get
         Set(ByVal Value As String)
-            Dim PipolProgramIDNoRet As String
             If IsFormLoaded = False Then
-                PipolProgramIDNoRet = ""
                 ' Before load the value is stored without the 24-character and hex checks, and no
                 ' keys are refreshed or events raised.
-                MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
+                MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, "")
             Else
                 If Len(Value) <> 24 Then
                     Call MsgBox("ProgramID Must have 24 Character (All Character of ProgramID Must be 0 To 9 OR A To F)", MsgBoxStyle.Exclamation, modRCKLIC.MessageTitle)
@@ -277,13 +267,11 @@ Public Class RCK02
                     Value = "0123456789ABCDEF01234567"
                     Call MsgBox("You can not change Program ID in Demo version", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
                 Else
-                    PipolProgramIDNoRet = ""
                     ' Comparing with the decoded current value means reassigning the same ID does
                     ' not refresh keys, repaint or raise the event. In demo mode this branch is
                     ' reached only with the demo ID, which is not stored.
-                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, PipolProgramIDNoRet)) Then
-                        PipolProgramIDNoRet = ""
-                        MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, PipolProgramIDNoRet)
+                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")) Then
+                        MyP_ProgramID = LicenseCodec.ShuffleKeyString(True, Value, "")
                         Call LicenseCodec.RefreshStoredRandomKeys()
                         Refresh()
                         RaiseEvent P_ProgramIDChange()
@@ -314,16 +302,12 @@ Public Class RCK02
             If modRCKLIC.LicenseNo = 100 Then
                 Return "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
             Else
-                Dim KeepDateNoRet As Boolean = False
-                Dim SeqNoRet As String = ""
-                Return LicenseCodec.ShuffleKeyString(KeepDateNoRet, MyP_Sequence, SeqNoRet)
+                Return LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
             End If
         End Get
         Set(ByVal Value As String)
-            Dim PipolSequenceNoRet As String
             If IsFormLoaded = False Then
-                PipolSequenceNoRet = ""
-                MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, PipolSequenceNoRet)
+                MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, "")
             Else
                 ' The rules are checked in this order: characters, then repeats, then a length of
                 ' 26. A string failing several rules shows only the first message.
@@ -340,12 +324,10 @@ Public Class RCK02
                     Value = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
                     Call MsgBox("You can not change Sequence no in Demo version", MsgBoxStyle.OkOnly, "Copy Controller Ver 2.0")
                 Else
-                    PipolSequenceNoRet = ""
                     ' As with the program ID, an unchanged sequence is not stored again and raises
                     ' no event.
-                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, PipolSequenceNoRet)) Then
-                        PipolSequenceNoRet = ""
-                        MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, PipolSequenceNoRet)
+                    If (modRCKLIC.LicenseNo <> 100) And (Value <> LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")) Then
+                        MyP_Sequence = LicenseCodec.ShuffleKeyString(True, Value, "")
                         Call LicenseCodec.RefreshStoredRandomKeys()
                         RaiseEvent P_SequenceChange()
                     End If
@@ -411,12 +393,8 @@ Public Class RCK02
     '*************************************************Output :
     Public Function M_UnProtectMID1(ByVal pMIDCode1 As String, ByRef pUniqueID As String, ByRef pUniqueID_Type As Main.BASEBORD_HDD_PROC_MAC_LABEL, ByRef pSoftwareID As Short) As Short
 
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         ' A nonzero result means the MID was rejected, and M_GetAct1 treats it that way.
         Dim RetValue As Short = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.LicenseNo, SequenceNo)
         Return RetValue
@@ -432,14 +410,10 @@ Public Class RCK02
         Dim pUniqueID As String = ""
         Dim pSoftwareID As Short
 
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
 
         Dim pUniqueID_Type As Main.BASEBORD_HDD_PROC_MAC_LABEL
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         Return_Code = LicenseCodec.ParseSerial17(pMIDCode1, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, modRCKLIC.LicenseNo, SequenceNo)
 
         If (Return_Code <> 0) Then
@@ -467,13 +441,9 @@ Public Class RCK02
         Dim CalcuProgramIDNo, SequenceNo As String
         Dim RetUnProtSoftID As Short
         Dim RetUnProtUniqID As String = ""
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
 
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         RetValue = LicenseCodec.ParseSerial16(pActivationCode1, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, modRCKLIC.LicenseNo, SequenceNo)
         ' The outputs are copied whatever the parse result.
         pUniqueID = RetUnProtUniqID
@@ -511,8 +481,6 @@ Public Class RCK02
         If Not (LicenseCodec.IsUpperLetterCode(pExtraCharacter)) Then Return -2
 
         Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode2 As String
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
 
         ' Uses its own MIDSD2 setting with the same two-letter rule as P_GetMID1, so each kind
         ' keeps a separate key.
@@ -526,10 +494,8 @@ Public Class RCK02
             MidSeed = LicenseCodec.RandomLetterPair()
             modRCKLIC.GetOrSaveSetting("S", "MIDSD2", MidSeed)
         End If
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         MIDCode2 = LicenseCodec.EncodeSerialWithSuffix(CalcuProgramIDNo, MidSeed, modRCKLIC.UniqueID, modRCKLIC.IdentifierSource, MyP_SoftwareID, modRCKLIC.LicenseNo, SequenceNo, pExtraCharacter)
         pMIDCode = Main.PastDasIntoString(MIDCode2, "5555", "")
         Return 0
@@ -541,13 +507,8 @@ Public Class RCK02
     '********************************************Output :
     Public Function M_UnProtectMID2(ByVal pMIDCode2 As String, ByRef pUniqueID As String, ByRef pUniqueID_Type As Main.BASEBORD_HDD_PROC_MAC_LABEL, ByRef pSoftwareID As Short, ByRef pExtraCharacter As String) As Short
 
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-
-        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         Return LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
     End Function
 
@@ -566,13 +527,9 @@ Public Class RCK02
         ElseIf Not ((Mid(pExtraCharacter, 1, 1) >= "A" And Mid(pExtraCharacter, 1, 1) <= "Z") And (Mid(pExtraCharacter, 2, 1) >= "A" And Mid(pExtraCharacter, 2, 1) <= "Z") And (Mid(pExtraCharacter, 3, 1) >= "A" And Mid(pExtraCharacter, 3, 1) <= "Z")) Then
             Return "-5"
         Else
-            Dim protCryptoProgramIDNoRet As Boolean = False
-            Dim PipolProgramIDNoRet As String = ""
 
-            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-            protCryptoProgramIDNoRet = False
-            PipolProgramIDNoRet = ""
-            SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+            SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
             ' The extra characters parsed from the MID are discarded. The activation code carries
             ' the pExtraCharacter given to this call.
             Return_Code = LicenseCodec.ParseSerial20(pMIDCode2, CalcuProgramIDNo, pUniqueID, pUniqueID_Type, pSoftwareID, pExtraCharacterRet, modRCKLIC.LicenseNo, SequenceNo)
@@ -593,12 +550,8 @@ Public Class RCK02
         Dim CalcuProgramIDNo, SequenceNo As String
         Dim RetUnProtSoftID As Short
         Dim RetUnProtUniqID As String = ""
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         RetValue = LicenseCodec.ParseSerial19(pActivationCode2, CalcuProgramIDNo, RetUnProtUniqID, RetUnProtSoftID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
         pUniqueID = RetUnProtUniqID
         pSoftwareID = RetUnProtSoftID
@@ -634,8 +587,6 @@ Public Class RCK02
         If Not (LicenseCodec.IsUpperLetterCode(pExtraCharacter)) Then Return -2
 
         Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode3 As String
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
 
         ' Separate MIDSD3 key, with the same two-letter rule.
         MidSeed = modRCKLIC.GetOrSaveSetting("G", "MIDSD3", "")
@@ -648,10 +599,8 @@ Public Class RCK02
             MidSeed = LicenseCodec.RandomLetterPair()
             modRCKLIC.GetOrSaveSetting("S", "MIDSD3", MidSeed)
         End If
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         ' Unlike kinds 1 and 2, no hardware ID is passed in. MID3 and its activation code are
         ' therefore not tied to modRCKLIC.UniqueID.
         MIDCode3 = LicenseCodec.EncodeLongSerial(CalcuProgramIDNo, MidSeed, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter)
@@ -665,13 +614,8 @@ Public Class RCK02
     '********************************************Output :
     Public Function M_UnProtectMID3(ByVal pMIDCode As String, ByRef pSoftwareID As Short, ByRef pExtraCharacter As String) As Short
 
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-
-        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         Return LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
     End Function
 
@@ -688,13 +632,9 @@ Public Class RCK02
             Return "-5"
         Else
             TestStr = ""
-            Dim protCryptoProgramIDNoRet As Boolean = False
-            Dim PipolProgramIDNoRet As String = ""
 
-            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-            protCryptoProgramIDNoRet = False
-            PipolProgramIDNoRet = ""
-            SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+            SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
             Return_Code = LicenseCodec.ParseSerial26(pMIDCode, CalcuProgramIDNo, pSoftwareID, TestStr, modRCKLIC.LicenseNo, SequenceNo)
             If (Return_Code <> 0) Then Return Trim(Str(Return_Code))
             ' The two-letter code therefore uses only the MID prefix and software ID. A MID
@@ -714,13 +654,9 @@ Public Class RCK02
         Dim RetValue As Short 'Function
         Dim CalcuProgramIDNo, SequenceNo As String
         Dim RetUnProtSoftID As Short
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
 
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         RetValue = LicenseCodec.ParseSerial27(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, modRCKLIC.LicenseNo, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
@@ -771,8 +707,6 @@ Public Class RCK02
             RetValue = -2
         Else
             Dim CalcuProgramIDNo, MidSeed, SequenceNo, MIDCode4 As String
-            Dim protCryptoProgramIDNoRet As Boolean = False
-            Dim PipolProgramIDNoRet As String = ""
 
             MidSeed = modRCKLIC.GetOrSaveSetting("G", "MIDSD4", "")
             If Len(MidSeed) = 2 Then
@@ -784,10 +718,8 @@ Public Class RCK02
                 MidSeed = LicenseCodec.RandomLetterPair()
                 modRCKLIC.GetOrSaveSetting("S", "MIDSD4", MidSeed)
             End If
-            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
-            protCryptoProgramIDNoRet = False
-            PipolProgramIDNoRet = ""
-            SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
+            SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
 
             MIDCode4 = LicenseCodec.EncodeFixedWidthSerial(CalcuProgramIDNo, MidSeed, modRCKLIC.LicenseNo, MyP_SoftwareID, SequenceNo, pExtraCharacter, pExtraCharacterWidth, RetProcCode)
             ' Unlike the other kinds, MID4 is returned without a dash mask. It is handed back even
@@ -823,15 +755,11 @@ Public Class RCK02
     ''' or-5= InCorrect ProgramID provided By User
     ''' or-6= SoftwareID Provided by User is not matched </returns> 
     Public Function M_UnProtectMID4(ByVal pMIDCode As String, ByRef pSoftwareID As Short, ByRef pExtraCharacter As String, ByRef pExtraCharacterWidth As Integer) As Short
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
 
-        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        Dim CalcuProgramIDNo As String = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
         Dim RetFunValue As Short
 
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        Dim SequenceNo As String = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         RetFunValue = LicenseCodec.ParseVariableSerial(pMIDCode, CalcuProgramIDNo, pSoftwareID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo)
         Return RetFunValue
     End Function
@@ -863,13 +791,9 @@ Public Class RCK02
         Else
             TempMidCode4_Char = ""
 
-            Dim ProtCryptoProgramIDNoRet As Boolean = False
-            Dim PipolProgramIDNoRet As String = ""
-            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(ProtCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+            CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
 
-            ProtCryptoProgramIDNoRet = False
-            PipolProgramIDNoRet = ""
-            SequenceNo = LicenseCodec.ShuffleKeyString(ProtCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+            SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
 
             ' The MID's extra characters are read using the width the caller passes, then
             ' discarded. Only the software ID is used below.
@@ -923,13 +847,9 @@ Public Class RCK02
         Dim CalcuProgramIDNo, SequenceNo As String
         Dim RetUnProtSoftID As Short
 
-        Dim protCryptoProgramIDNoRet As Boolean = False
-        Dim PipolProgramIDNoRet As String = ""
-        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_ProgramID, PipolProgramIDNoRet)
+        CalcuProgramIDNo = LicenseCodec.ShuffleKeyString(False, MyP_ProgramID, "")
 
-        protCryptoProgramIDNoRet = False
-        PipolProgramIDNoRet = ""
-        SequenceNo = LicenseCodec.ShuffleKeyString(protCryptoProgramIDNoRet, MyP_Sequence, PipolProgramIDNoRet)
+        SequenceNo = LicenseCodec.ShuffleKeyString(False, MyP_Sequence, "")
         RetValue = LicenseCodec.ParsePrefixedVariableSerial(pActivationCode, CalcuProgramIDNo, RetUnProtSoftID, pExtraCharacter, pExtraCharacterWidth, modRCKLIC.LicenseNo, SequenceNo)
         pSoftwareID = RetUnProtSoftID
         If RetValue = 0 Then
