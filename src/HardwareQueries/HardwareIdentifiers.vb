@@ -182,7 +182,6 @@ err_:
 				Dim item As ManagementObject
 				Dim mDriveInfo As DriveInfo
 				Dim AllDriveInfo As List(Of DriveInfo) = New List(Of DriveInfo)
-				Dim FinalSerial As String = "ABABABABAB"
 				FOUND_IT = False
 				searcher = New ManagementObjectSearcher("SELECT * FROM Win32_DiskDrive")
 				For Each item In searcher.Get()
@@ -227,7 +226,6 @@ err_:
 				Dim item As ManagementObject
 				Dim mDriveInfo As DriveInfo
 				Dim AllDriveInfo As List(Of DriveInfo) = New List(Of DriveInfo)
-				Dim FinalSerial As String = "ABABABABAB"
 				FOUND_IT = False
 				searcher = New ManagementObjectSearcher("SELECT * FROM Win32_DiskDrive")
 				For Each item In searcher.Get()

@@ -65,10 +65,6 @@ Module LicenseCodec
         '英文大写+数字+4444
 
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
-
-        TEMP_Check = 0
-        TEMP_String = ""
 
         v = serial
 
@@ -89,12 +85,8 @@ Module LicenseCodec
 
     Public Function ParseSerial16(ByVal input As String, ByVal MAC_ID As String, ByRef serial As String, ByRef Insertion As Short, ByVal Check As Double, ByVal HID_Key As String) As Short
         '英文大写+数字+4444
-        Dim TEMP_Check As Double, TEMP_String As String
         Dim v As String
         Dim bf As Boolean
-
-        TEMP_Check = 0
-        TEMP_String = ""
 
         v = Replace(input, "-", "")
         If Len(v) <> 16 Then
@@ -191,10 +183,6 @@ Module LicenseCodec
         '英文大写+数字+20位
 
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
-
-        TEMP_Check = 0
-        TEMP_String = ""
 
         v = serial
         v = v & Chr(Insertion + 64)
@@ -214,12 +202,8 @@ Module LicenseCodec
 
     Public Function ParseSerial19(ByVal input As String, ByVal MAC_ID As String, ByRef serial As String, ByRef Insertion As Short, ByRef KEY_Protector As String, ByVal Check As Double, ByVal HID_Key As String) As Short
         '英文大写+数字+20位
-        Dim TEMP_Check As Double, TEMP_String As String
         Dim v As String
         Dim bf As Boolean
-
-        TEMP_Check = 0
-        TEMP_String = ""
 
         v = Replace(input, "-", "")
         If Len(v) <> 19 Then
@@ -310,10 +294,6 @@ Module LicenseCodec
         '英文大写+数字+20位
 
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
-
-        TEMP_Check = 0
-        TEMP_String = ""
 
         v = "A" & Right("AAAAAAAAAAAAAAAAAAAA" & UNQ_ID, 20)
         v = v & Chr(Insertion + 64)
@@ -334,12 +314,9 @@ Module LicenseCodec
     Public Function ParseSerial27(ByVal input As String, ByVal MAC As String, ByRef Insertion As Short, ByRef UNQ_ID As String, ByVal Check As Double, ByVal HID_Key As String) As Short
         '英文大写+数字+20位
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
 
         Dim bf As Boolean
 
-        TEMP_Check = 0
-        TEMP_String = ""
         v = ""
 
         v = Replace(input, "-", "")
@@ -364,8 +341,6 @@ Module LicenseCodec
         End If
 
         v = Left(v, Len(v) - 3)
-
-        TEMP_String = Mid(v, 1, 1)
 
         UNQ_ID = Mid(v, 2, 20)
 
@@ -450,11 +425,8 @@ Module LicenseCodec
     Public Function EncodeVariableWidthSerial(ByVal PRD_ID As String, ByVal MAC As String, ByVal Insertion As Short, ByVal UNQ_ID As String, ByVal UNQ_DIG As Integer, ByVal Check As Double, ByVal HID_Key As String, ByRef ErrCode As Integer) As String
         '英文大写+数字+30位 (1-30)
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
         Dim bf As Boolean
 
-        TEMP_Check = 0
-        TEMP_String = ""
         v = ""
 
         If UNQ_DIG < 1 Or UNQ_DIG > 30 Then
@@ -489,13 +461,7 @@ Module LicenseCodec
     Public Function ParsePrefixedVariableSerial(ByVal input As String, ByVal MAC As String, ByRef Insertion As Short, ByRef UNQ_ID As String, ByVal UNQ_DIG As Integer, ByVal Check As Double, ByVal HID_Key As String) As Short
         '英文大写+数字+30位
         Dim v As String
-        Dim TEMP_Check As Double, TEMP_String As String
-        Dim TEMP_STR_PART1 As String
         Dim bf As Boolean
-
-        TEMP_Check = 0
-        TEMP_String = ""
-        TEMP_STR_PART1 = ""
 
         v = Replace(input, "-", "")
         If Len(v) <> 7 + UNQ_DIG Then
@@ -524,8 +490,6 @@ Module LicenseCodec
         End If
 
         v = Left(v, Len(v) - 3)
-
-        TEMP_STR_PART1 = Mid(v, 1, 1)
 
         UNQ_ID = Mid(v, 2, UNQ_DIG)
 
@@ -620,8 +584,7 @@ Module LicenseCodec
     End Function
 
     Public Sub FromLetterValues(ByRef strinstr As String, ByRef inta() As Integer)
-        Dim i, j As Integer
-        j = 0
+        Dim i As Integer
         strinstr = ""
         For i = 1 To UBound(inta)
             strinstr = strinstr & Chr(inta(i) + 64)
