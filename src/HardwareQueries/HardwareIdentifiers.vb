@@ -12,7 +12,7 @@ Namespace HardwareQueries
 		'Get CPU identify
 		'-----------------
 		Public Function GetProcessorId() As String
-			Dim QZ As ManagementObject
+			Dim processor As ManagementObject
 			Dim squery As SelectQuery
 			Dim rProcessorId As String
 			Dim searcher As ManagementObjectSearcher
@@ -23,9 +23,9 @@ Namespace HardwareQueries
 			squery = New SelectQuery("Win32_processor")
 			searcher = New ManagementObjectSearcher(squery)
 
-			For Each QZ In searcher.Get
-				tmp = QZ("processorId").ToString
-			Next QZ
+			For Each processor In searcher.Get
+				tmp = processor("processorId").ToString
+			Next processor
 
 			If Trim(UCase(tmp)) = "NONE" Then
 				tmp = ""

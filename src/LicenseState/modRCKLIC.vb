@@ -20,15 +20,15 @@ Friend Module modRCKLIC
     ''' <summary>
     ''' Tries sources in a fixed order: board, disk, processor, MAC, then volume (automatic mode
     ''' only). A result equal to "ABABABABAB" counts as no identifier and moves on to the next
-    ''' source. arragehdd is set only when a source succeeds. If every source fails, the last result
-    ''' is returned and arragehdd keeps its value. A mode that matches no branch returns "".
+    ''' source. idSource is set only when a source succeeds. If every source fails, the last result
+    ''' is returned and idSource keeps its value. A mode that matches no branch returns "".
     ''' </summary>
-    Public Function ResolveHardwareId(ByVal mode_ As RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC, ByRef arragehdd As RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL) As String
+    Public Function ResolveHardwareId(ByVal mode_ As RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC, ByRef idSource As RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL) As String
         Dim strAutoSerNo As String = ""
         If ((mode_ = RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Or (mode_ = RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC.E_BASEBORDSR)) Then
             strAutoSerNo = HardwareQueries.HardwareIdentifiers.GetBaseBoardSerial()
             If strAutoSerNo <> "ABABABABAB" Then
-                arragehdd = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_BASEBORDNO
+                idSource = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_BASEBORDNO
                 Return strAutoSerNo
             End If
         End If
@@ -38,7 +38,7 @@ Friend Module modRCKLIC
             Dim blnHDDAllDrives As Boolean = False
             strAutoSerNo = HardwareQueries.HardwareIdentifiers.GetDiskSerials(blnHDDAllDrives, Nothing)
             If strAutoSerNo <> "ABABABABAB" Then
-                arragehdd = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_HDDSR
+                idSource = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_HDDSR
                 Return strAutoSerNo
             End If
         End If
@@ -46,7 +46,7 @@ Friend Module modRCKLIC
             (mode_ = RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC.E_PROCESSORSRNO)) Then
             strAutoSerNo = HardwareQueries.HardwareIdentifiers.GetProcessorId()
             If strAutoSerNo <> "ABABABABAB" Then
-                arragehdd = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_PROCESSORID
+                idSource = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_PROCESSORID
                 Return strAutoSerNo
             End If
         End If
@@ -54,7 +54,7 @@ Friend Module modRCKLIC
             (mode_ = RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC.E_MACADDRES)) Then
             strAutoSerNo = HardwareQueries.HardwareIdentifiers.GetMacAddress()
             If strAutoSerNo <> "ABABABABAB" Then
-                arragehdd = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_MACADDRESS
+                idSource = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_MACADDRESS
                 Return strAutoSerNo
             End If
         End If
@@ -63,7 +63,7 @@ Friend Module modRCKLIC
         If (mode_ = RCK02Net.Main.AUTO_BASEBORD_HDD_PROC_MAC.E_AUTOSEEK) Then
             strAutoSerNo = VolumeSerial.VolumeSerialHelper.GetVolumeId("")
             If strAutoSerNo <> "ABABABABAB" Then
-                arragehdd = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_HDDLABEL
+                idSource = RCK02Net.Main.BASEBORD_HDD_PROC_MAC_LABEL.E_HDDLABEL
                 Return strAutoSerNo
             End If
         End If
