@@ -1,9 +1,6 @@
 Option Explicit On
 Option Strict On
-Imports SessionStorage.SessionBag
-Imports System.Security.Cryptography
 Imports System.Runtime.InteropServices
-Imports VolumeSerial.VolumeSerialHelper
 
 Namespace VolumeSerial
 Friend Module VolumeSerialHelper
